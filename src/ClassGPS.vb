@@ -283,7 +283,8 @@ Public Class ClassGPS
                 count = pSerialPort.BytesToRead
                 ' Unframed bytes stay in bytebuffer, so offset plus count must fit in its 5001
                 ' bytes. Otherwise Read throws, and the catch below closes the port.
-                pSerialPort.Read(bytebuffer, offset, count)
+                ' Under Mono a Read of 0 bytes waits for data and would hang the UI thread.
+                If count > 0 Then pSerialPort.Read(bytebuffer, offset, count)
                 For i = 0 To count - 1
                     ' CONVERTIT ASC EN CHAINE
                     ' LES SF202 RETOURNE DES FRAMES DE MESURE TOUTES LES SECONDES VIA LA COMMUNICATION SERIE

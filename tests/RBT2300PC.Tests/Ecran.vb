@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
-Imports RBT_2300PC
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
