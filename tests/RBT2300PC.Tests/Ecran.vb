@@ -39,7 +39,10 @@ Public Module Ecran
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "geoid.pbm"), Path.Combine(Dossier, "geoid.pbm"), True)
     End Sub
 
-    ''' <summary>Runs a test's body on the forms' thread; an exception on that thread fails it.</summary>
+    ''' <summary>
+    ''' Runs a test's body on the forms' thread; an exception on that thread fails it. The program's
+    ''' port is closed at the end.
+    ''' </summary>
     Public Sub Sur(ByVal corps As Action)
         Dim echec As Exception = Nothing
         If porte Is Nothing Then Lancer()
@@ -53,6 +56,8 @@ Public Module Ecran
                                            Catch ex As Exception
                                                echec = ex
                                            End Try
+                                           ' The stand-in ends with the test: the port closes first.
+                                           If RBT_2300PC.My.MyProject.Forms.m_Form1 IsNot Nothing Then F.pGPS.Stop()
                                        End Sub))
         If echec IsNot Nothing Then ExceptionDispatchInfo.Capture(echec).Throw()
     End Sub
