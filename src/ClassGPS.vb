@@ -107,9 +107,9 @@ Public Class ClassGPS
    
     Private Shared Function ToUnit(ByVal wDeg As Integer, ByVal wMin As Integer, ByVal wSec As Integer) As Single
 
-        ' Only degrees and whole minutes count, and wSec is not used. Example: 4807.038 gives 48 +
-        ' 7/60, about 48.1167.
-        Return (wDeg + wMin / 60.0F)
+        ' wSec holds the four digits after the point, ten-thousandths of a minute. Example:
+        ' 4807.0380 gives 48 + 7.038/60, about 48.1173.
+        Return (wDeg + (wMin + wSec / 10000.0F) / 60.0F)
 
     End Function
 
@@ -498,9 +498,8 @@ Public Class ClassGPS
             Alerte = lStrTab(2)
 
             Try
-                ' Replacing "." with "," makes the parse depend on a culture whose decimal
-                ' separator is the comma. If the parse fails, Vitesse stays 0.
-                Vitesse = Single.Parse(lStrTab(7).Replace(".", ",")) * 1.853184F
+                ' NMEA numbers use a point, whatever the culture. If the parse fails, Vitesse stays 0.
+                Vitesse = Single.Parse(lStrTab(7), CultureInfo.InvariantCulture) * 1.853184F
 
             Catch
 
@@ -559,7 +558,7 @@ Public Class ClassGPS
             NbSat = CInt(lStrTab(7))
 
             Try
-                DOP = Single.Parse(lStrTab(8).Replace(".", ","))
+                DOP = Single.Parse(lStrTab(8), CultureInfo.InvariantCulture)
             Catch
             End Try
 

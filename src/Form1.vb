@@ -521,22 +521,23 @@ Public Class Form1
             NMEA.Label_S22.Text = Format(wInfoGSV.sat(2), "00") & " " & barres(2)
             NMEA.Label_S23.Text = Format(wInfoGSV.sat(3), "00") & " " & barres(3)
         End If
-        ' When fewer GSV sentences are announced, the rows they would fill are blanked.
+        ' When fewer GSV sentences are announced, the rows they would fill get the
+        ' designer's empty row "--".
         Select Case wInfoGSV.Nbtrame
             Case 1
-                NMEA.Label_S10.Text = ""
-                NMEA.Label_S11.Text = ""
-                NMEA.Label_S12.Text = ""
-                NMEA.Label_S13.Text = ""
-                NMEA.Label_S20.Text = ""
-                NMEA.Label_S21.Text = ""
-                NMEA.Label_S22.Text = ""
-                NMEA.Label_S23.Text = ""
+                NMEA.Label_S10.Text = "--"
+                NMEA.Label_S11.Text = "--"
+                NMEA.Label_S12.Text = "--"
+                NMEA.Label_S13.Text = "--"
+                NMEA.Label_S20.Text = "--"
+                NMEA.Label_S21.Text = "--"
+                NMEA.Label_S22.Text = "--"
+                NMEA.Label_S23.Text = "--"
             Case 2
-                NMEA.Label_S20.Text = ""
-                NMEA.Label_S21.Text = ""
-                NMEA.Label_S22.Text = ""
-                NMEA.Label_S23.Text = ""
+                NMEA.Label_S20.Text = "--"
+                NMEA.Label_S21.Text = "--"
+                NMEA.Label_S22.Text = "--"
+                NMEA.Label_S23.Text = "--"
         End Select
         ' Blue when the ID is in the last GSA list. The "00" test keeps a 00 label from matching
         ' the "00" entries liste_sat_fix can hold.
