@@ -17,11 +17,11 @@ Public Class prefer
         End If
         Dim savefil As String = SaveFileDialog1.FileName
 
-        ' Only the folder is kept, with its trailing backslash: "C:\dumps\rien_ecrire_ici.txt" has
-        ' 3 parts, and 28 - 19 = 9 gives "C:\dumps\".
-        longfile = savefil.Split("\"c).Length
+        ' Only the folder is kept, with its trailing separator (the system's: "\" on Windows, "/"
+        ' under Mono): "C:\dumps\rien_ecrire_ici.txt" has 3 parts, and 28 - 19 = 9 gives "C:\dumps\".
+        longfile = savefil.Split(Path.DirectorySeparatorChar).Length
         Dim [long] As Integer = savefil.Length - _
-            savefil.Split("\"c)(longfile - 1).Length
+            savefil.Split(Path.DirectorySeparatorChar)(longfile - 1).Length
         chemin = savefil.Substring(0, [long])
         Dirname.Text = chemin
 

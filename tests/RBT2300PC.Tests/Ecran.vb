@@ -20,6 +20,8 @@ Public Module Ecran
     Private porte As Control
     Private minuteur As Windows.Forms.Timer
     Private reponse As DialogResult
+    Private fichier As FileDialog
+    Private choix As String
 
     Private Sub Lancer()
         Dim pret As New ManualResetEvent(False)
@@ -83,11 +85,21 @@ Public Module Ecran
         reponse = r
     End Sub
 
+    ''' <summary>The next file dialog of this kind is answered with this path, as if typed.</summary>
+    Public Sub Choisir(ByVal dialogue As FileDialog, ByVal chemin As String)
+        fichier = dialogue
+        choix = chemin
+    End Sub
+
     Private Sub Repondre(ByVal sender As Object, ByVal e As EventArgs)
         For Each boite In Application.OpenForms.Cast(Of Form)().ToList()
             If boite.GetType().Name = "MessageBoxForm" AndAlso vues.Add(boite) Then
                 Boites.Add(CStr(boite.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(boite)))
                 boite.DialogResult = reponse
+            ElseIf boite.GetType().Name = "DialogForm" AndAlso fichier IsNot Nothing AndAlso vues.Add(boite) Then
+                GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fichier).Text = choix
+                fichier = Nothing
+                CType(boite.AcceptButton, Button).PerformClick()
             End If
         Next
     End Sub
@@ -101,17 +113,19 @@ Public Module Ecran
 
     ''' <summary>
     ''' A new start of the program: ends the running one, writes pref.txt beside the exe ("PORT
-    ''' FORMAT MULTI" after the dump folder) and shows Form1, whose Load reads it.
+    ''' FORMAT MULTI" after the dump folder; none: pref.txt stays) and shows Form1, whose Load reads it.
     ''' </summary>
     Public Function Demarrer(ByVal port As String, Optional ByVal options As String = "OZI X24") As Form1
+        If port IsNot Nothing Then
+            Directory.CreateDirectory(Dumps)
+            File.WriteAllText(Path.Combine(Dossier, "pref.txt"), Dumps & vbLf & port & " " & options & vbLf)
+        End If
         With RBT_2300PC.My.MyProject.Forms
             If .m_Form1 IsNot Nothing Then .m_Form1.pGPS.Stop()
             .Form1 = Nothing
             .NMEA = Nothing
             .prefer = Nothing
         End With
-        Directory.CreateDirectory(Dumps)
-        File.WriteAllText(Path.Combine(Dossier, "pref.txt"), Dumps & vbLf & port & " " & options & vbLf)
         F.Show()
         Return F
     End Function
