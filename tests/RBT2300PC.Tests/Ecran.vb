@@ -64,6 +64,21 @@ Public Module Ecran
         If echec IsNot Nothing Then ExceptionDispatchInfo.Capture(echec).Throw()
     End Sub
 
+    ''' <summary>Runs clic, which opens fenetre (modal), then corps in that window, then closes it.</summary>
+    Public Sub Dans(ByVal fenetre As Form, ByVal clic As Action, ByVal corps As Action)
+        Dim echec As Exception = Nothing
+        AddHandler fenetre.Shown, Sub()
+                                      Try
+                                          corps()
+                                      Catch ex As Exception
+                                          echec = ex
+                                      End Try
+                                      fenetre.Close()
+                                  End Sub
+        clic()
+        If echec IsNot Nothing Then ExceptionDispatchInfo.Capture(echec).Throw()
+    End Sub
+
     ''' <summary>Lets the program run until the condition holds; False if it still fails after ms.</summary>
     Public Function Attendre(ByVal condition As Func(Of Boolean), Optional ByVal ms As Integer = 10000) As Boolean
         Dim fin = Environment.TickCount + ms

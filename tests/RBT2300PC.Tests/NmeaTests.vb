@@ -1,23 +1,12 @@
 Imports System.Drawing
-Imports System.Runtime.ExceptionServices
 
 ''' <summary>Live NMEA from the stand-in in GM mode: status line, alert colour, NMEA window.</summary>
 Public Class NmeaTests
 
-    ''' <summary>Clicks the alert square and runs corps in the NMEA window it opens (modal).</summary>
+    ''' <summary>Clicks the alert square and runs corps in the NMEA window it opens.</summary>
     Private Shared Sub DansNMEA(ByVal f As Form1, ByVal corps As Action(Of NMEA))
-        Dim echec As Exception = Nothing
         Dim fenetre = RBT_2300PC.My.MyProject.Forms.NMEA
-        AddHandler fenetre.Shown, Sub()
-                                      Try
-                                          corps(fenetre)
-                                      Catch ex As Exception
-                                          echec = ex
-                                      End Try
-                                      fenetre.Close()
-                                  End Sub
-        f.PAN_Alerte.PerformClick()
-        If echec IsNot Nothing Then ExceptionDispatchInfo.Capture(echec).Throw()
+        Dans(fenetre, Sub() f.PAN_Alerte.PerformClick(), Sub() corps(fenetre))
     End Sub
 
     Private Shared Function Barres(ByVal snr As Integer) As String

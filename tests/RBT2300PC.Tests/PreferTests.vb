@@ -1,5 +1,3 @@
-Imports System.Runtime.ExceptionServices
-
 ''' <summary>The pref... dialog, pref.txt and MMI.txt beside the exe.</summary>
 Public Class PreferTests
 
@@ -12,20 +10,13 @@ Public Class PreferTests
                 f.sortie.SelectedIndex = 0
                 f.multi.SelectedIndex = 0
                 Dim p = RBT_2300PC.My.MyProject.Forms.prefer
-                Dim echec As Exception = Nothing
-                AddHandler p.Shown, Sub()
-                                        Try
-                                            Assert.Equal(Dumps, p.Dirname.Text)
-                                            Assert.Equal("/tmp/rbt2300-essai/ttyP NMEA X", p.TextBox_COM.Text)
-                                            Choisir(p.SaveFileDialog1, choisi & "rien_ecrire_ici.txt")
-                                            p.dir.PerformClick()
-                                        Catch ex As Exception
-                                            echec = ex
-                                        End Try
-                                        p.Close()
-                                    End Sub
-                f.prefs.PerformClick()
-                If echec IsNot Nothing Then ExceptionDispatchInfo.Capture(echec).Throw()
+                Dans(p, Sub() f.prefs.PerformClick(),
+                     Sub()
+                         Assert.Equal(Dumps, p.Dirname.Text)
+                         Assert.Equal("/tmp/rbt2300-essai/ttyP NMEA X", p.TextBox_COM.Text)
+                         Choisir(p.SaveFileDialog1, choisi & "rien_ecrire_ici.txt")
+                         p.dir.PerformClick()
+                     End Sub)
                 Assert.Equal(choisi, f.dump_path)
                 Assert.Equal(choisi, p.Dirname.Text)
                 Assert.Equal({"NMEA", "X"}, {f.sortie.SelectedItem, f.multi.SelectedItem})
