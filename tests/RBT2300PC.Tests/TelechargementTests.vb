@@ -24,11 +24,16 @@ Public Class TelechargementTests
         Return Double.Parse(texte, inv)
     End Function
 
-    ''' <summary>OPEN, LISTE, a click on file index, OK: the lines of each file written.</summary>
-    Private Shared Function Telecharger(ByVal options As String, ByVal index As Integer, ByVal fin As String, ParamArray ByVal noms As String()) As List(Of String())
+    ''' <summary>Empties the dump folder.</summary>
+    Private Shared Sub Vider()
         For Each vieux In Directory.GetFiles(Dumps)
             File.Delete(vieux)
         Next
+    End Sub
+
+    ''' <summary>OPEN, LISTE, a click on file index, OK: the lines of each file written.</summary>
+    Private Shared Function Telecharger(ByVal options As String, ByVal index As Integer, ByVal fin As String, ParamArray ByVal noms As String()) As List(Of String())
+        Vider()
         Dim lignes As New List(Of String())
         Using rbt As New Simulateur()
             Sur(Sub()
@@ -138,9 +143,7 @@ Public Class TelechargementTests
 
     <Fact>
     Public Sub Annuler_n_ecrit_rien_ni_ne_pagine()
-        For Each vieux In Directory.GetFiles(Dumps)
-            File.Delete(vieux)
-        Next
+        Vider()
         Using rbt As New Simulateur()
             Sur(Sub()
                     Dim f = LiaisonTests.Ouvrir(rbt, "OZI 1")
