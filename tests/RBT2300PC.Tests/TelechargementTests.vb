@@ -24,8 +24,9 @@ Public Class TelechargementTests
         Return Double.Parse(texte, inv)
     End Function
 
-    ''' <summary>Empties the dump folder.</summary>
+    ''' <summary>Empties the dump folder (made first if need be).</summary>
     Private Shared Sub Vider()
+        Directory.CreateDirectory(Dumps)
         For Each vieux In Directory.GetFiles(Dumps)
             File.Delete(vieux)
         Next
