@@ -650,6 +650,8 @@ Public Class Form1
     ByVal e As System.EventArgs) Handles dump.Click
         TextBox1.Text = texte_listing_directory
         dumpAuto = False
+        ' A fresh listing: list updates on again (a click or a Cancel may have left them off).
+        refresh_LOG101 = True
         ' Asks for the configuration again, then restarts the listing at index 0. The list must be
         ' cleared before the first LOG101 reply so the indices line up.
         pGPS.write(pGPS.trame_GPS("PROY108,"))

@@ -3,7 +3,11 @@ Public Class LiaisonTests
 
     ''' <summary>A fresh start on the stand-in's port, then OPEN and its LOG108 reply.</summary>
     Friend Shared Function Ouvrir(ByVal rbt As Simulateur, Optional ByVal options As String = "OZI X24") As Form1
-        Dim f = Demarrer(rbt.Port, options)
+        Return Ouvrir(Demarrer(rbt.Port, options))
+    End Function
+
+    ''' <summary>OPEN in the running program, then its LOG108 reply.</summary>
+    Friend Shared Function Ouvrir(ByVal f As Form1) As Form1
         f.BOU_Start.PerformClick()
         Assert.True(Attendre(Function() f.nb_fichiers > 0 OrElse f.pas.SelectedIndex >= 0), "no LOG108")
         Return f
@@ -51,6 +55,18 @@ Public Class LiaisonTests
                     Lister(f, 3)
                     Assert.Equal({"0_20261214,0,2,14", "1_20261214,280,2,5", "2_20261215,380,0,23"}, f.ListBox1.Items.Cast(Of String)())
                     Assert.Equal("100%", f.pourcentage.Text)
+                End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Un_clic_dans_la_liste_avant_LISTE_n_empeche_pas_le_listing()
+        Using rbt As New Simulateur()
+            Sur(Sub()
+                    Dim f = Demarrer(rbt.Port)
+                    f.ListBox1.SelectedIndex = 0
+                    Assert.Single(Boites)
+                    Lister(Ouvrir(f), 3)
                 End Sub)
         End Using
     End Sub

@@ -143,7 +143,7 @@ Public Class TelechargementTests
     End Sub
 
     <Fact>
-    Public Sub Annuler_n_ecrit_rien_ni_ne_pagine()
+    Public Sub Annuler_n_ecrit_rien_ni_ne_pagine_et_LISTE_liste_encore()
         Vider()
         Using rbt As New Simulateur()
             Sur(Sub()
@@ -155,6 +155,7 @@ Public Class TelechargementTests
                     Patienter(1000)
                     Assert.Equal("0_20261214 08:30:00", f.TextBox1.Text)
                     Assert.Empty(Directory.GetFiles(Dumps))
+                    LiaisonTests.Lister(f, 3)
                 End Sub)
         End Using
     End Sub
