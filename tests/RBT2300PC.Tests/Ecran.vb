@@ -132,7 +132,6 @@ Public Module Ecran
     ''' </summary>
     Public Function Demarrer(ByVal port As String, Optional ByVal options As String = "OZI X24") As Form1
         If port IsNot Nothing Then
-            Directory.CreateDirectory(Dumps)
             File.WriteAllText(Path.Combine(Dossier, "pref.txt"), Dumps & vbLf & port & " " & options & vbLf)
         End If
         With RBT_2300PC.My.MyProject.Forms
