@@ -129,16 +129,18 @@ Public Class TelechargementTests
     <Fact>
     Public Sub En_24_les_fichiers_du_meme_jour_vont_dans_une_sortie()
         Dim plt = Telecharger("OZI 24", 0, "1_20261214", "0_20261214.plt")(0)
-        Dim fixes = Piste()(0).Concat(Piste()(1)).ToList()
+        Dim fichiers = Piste()
+        Dim fixes = fichiers(0).Concat(fichiers(1)).ToList()
         Assert.Equal(fixes.Select(Function(x) x(0)), plt.Skip(6).Select(Function(l) l.Split(","c)(6)))
     End Sub
 
     <Fact>
     Public Sub En_X_le_fichier_suivant_suit_sans_seconde_confirmation()
         Dim sorties = Telecharger("GPX X", 1, "2_20261215", "1_20261214.gpx", "2_20261215.gpx")
+        Dim fichiers = Piste()
         For k = 0 To 1
             Dim temps = sorties(k).Where(Function(l) l.StartsWith("<time>")).Skip(1).Select(Function(l) l.Substring(17, 8))
-            Assert.Equal(Piste()(k + 1).Select(Function(x) x(0)), temps)
+            Assert.Equal(fichiers(k + 1).Select(Function(x) x(0)), temps)
         Next
     End Sub
 
