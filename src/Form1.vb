@@ -330,8 +330,11 @@ Public Class Form1
                         refresh_LOG101 = True
                         If sortie.SelectedIndex = 0 Then
                             ' Drops the trailing vbCrLf, since WriteLine adds the last line break.
-                            fichier_mem = fichier_mem.Substring(0, fichier_mem.Length - 2)
-                            EcrireDump(fichier_mem, nom_fichier & ".plt")
+                            ' Empty when the last point flushed the buffer: nothing is left to write.
+                            If fichier_mem <> "" Then
+                                fichier_mem = fichier_mem.Substring(0, fichier_mem.Length - 2)
+                                EcrireDump(fichier_mem, nom_fichier & ".plt")
+                            End If
                         ElseIf sortie.SelectedIndex = 1 Then
                             EcrireDump(fichier_mem, nom_fichier & ".gpx")
                             ' Closes, in reverse order, the elements opened by Header_GPX.

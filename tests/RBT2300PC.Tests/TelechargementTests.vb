@@ -79,6 +79,23 @@ Public Class TelechargementTests
     End Sub
 
     <Fact>
+    Public Sub En_plt_un_501e_point_en_fin_de_fichier_finit_le_fichier()
+        Vider()
+        Dim piste = "file 20261216 0" & vbLf & String.Concat(Enumerable.Range(0, 501).Select(Function(i) "fix 00:" & (i \ 60).ToString("00") & ":" & (i Mod 60).ToString("00") & " 48.8 2.3 0 0 A" & vbLf))
+        Using rbt As New Simulateur(piste)
+            Sur(Sub()
+                    Dim f = LiaisonTests.Ouvrir(rbt, "OZI 1")
+                    LiaisonTests.Lister(f, 1)
+                    f.ListBox1.SelectedIndex = 0
+                    Assert.True(Attendre(Function() f.TextBox1.Text = f.texte_fin_fichier & "0_20261216", 30000), f.TextBox1.Text)
+                End Sub)
+        End Using
+        Dim plt = File.ReadAllLines(Path.Combine(Dumps, "0_20261216.plt"))
+        Assert.Equal(6 + 501, plt.Length)
+        Assert.EndsWith(",00:08:20,   0", plt.Last())
+    End Sub
+
+    <Fact>
     Public Sub En_gpx_sur_plusieurs_paquets()
         Dim gpx = String.Join(vbLf, Telecharger("GPX 1", 0, "0_20261214", "0_20261214.gpx")(0))
         Dim fixes = Piste()(0)
