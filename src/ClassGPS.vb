@@ -633,10 +633,11 @@ Public Class ClassGPS
                 sig(i) = 0
             Next i
 
+            ' Elevation and azimuth are empty until the satellite is placed; they stay 0.
             For i = 0 To j - 1
                 sat(i) = CInt(lStrTab(4 + (4 * i)))
-                el(i) = CInt(lStrTab(4 + (4 * i) + 1))
-                az(i) = CInt(lStrTab(4 + (4 * i) + 2))
+                If lStrTab(4 + (4 * i) + 1) <> "" Then el(i) = CInt(lStrTab(4 + (4 * i) + 1))
+                If lStrTab(4 + (4 * i) + 2) <> "" Then az(i) = CInt(lStrTab(4 + (4 * i) + 2))
                 sig(i) = lStrTab(4 + (4 * i) + 3)
 
             Next i

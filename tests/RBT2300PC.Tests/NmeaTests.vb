@@ -62,4 +62,18 @@ Public Class NmeaTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Un_satellite_sans_elevation_ni_azimut_est_montre()
+        Using rbt As New Simulateur()
+            Sur(Sub()
+                    Dim f = LiaisonTests.Ouvrir(rbt)
+                    Dim n = RBT_2300PC.My.MyProject.Forms.NMEA
+                    rbt.Envoyer(f.pGPS.trame_GPS("GPGSV,1,1,02,05,,,,07,12,034,21"))
+                    Assert.True(Attendre(Function() n.Label_S1.Text.StartsWith("07")), n.Label_S1.Text)
+                    Assert.Equal("05 ", n.Label_S0.Text)
+                    Assert.Empty(Boites)
+                End Sub)
+        End Using
+    End Sub
+
 End Class

@@ -29,6 +29,14 @@ Public Class Simulateur
         processus.Add(Process.Start("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "RBT2300Stub.exe") & """ " & logger & " """ & If(piste, Exemple) & """"))
     End Sub
 
+    ''' <summary>Sends a whole frame to the program from the logger's end, as the logger would.</summary>
+    Public Sub Envoyer(ByVal trame As String)
+        Dim octets = Text.Encoding.ASCII.GetBytes(trame)
+        Using logger As New FileStream(Path.Combine(dossier, "logger"), FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
+            logger.Write(octets, 0, octets.Length)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each p In Enumerable.Reverse(processus)
             p.Kill()
