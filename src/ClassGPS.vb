@@ -394,9 +394,11 @@ Public Class ClassGPS
                                     Catch
                                         ' TRAME NON NORMALISEE => OUBLIE
                                     End Try
+                                    ' The poll stops while the message is up, or each tick would
+                                    ' come back here and open another one.
                                     If Not (lMyObjet Is Nothing) Then
                                         RaiseEvent NewInfoGSV(lMyObjet)
-                                    Else : MsgBox("nothing GSV")
+                                    Else : pTimer.Enabled = False : MsgBox("nothing GSV") : pTimer.Enabled = True
                                     End If
                                 Case "GPGSA,"
                                     ' ON SIMPLIFIE LA TRAME POUR FAIRE REMONTER UNE INFORMATION INDUSTRIELLE
@@ -424,7 +426,7 @@ Public Class ClassGPS
                                     End Try
                                     If Not (lMyObjet Is Nothing) Then
                                         RaiseEvent NewLOG102(lMyObjet)
-                                    Else : MsgBox("nothing objet LOG102")
+                                    Else : pTimer.Enabled = False : MsgBox("nothing objet LOG102") : pTimer.Enabled = True
                                     End If
                                 Case "LOG108"
                                     ' ON SIMPLIFIE LA TRAME POUR FAIRE REMONTER UNE INFORMATION INDUSTRIELLE
@@ -437,7 +439,7 @@ Public Class ClassGPS
                                     End Try
                                     If Not (lMyObjet Is Nothing) Then
                                         RaiseEvent NewLOG108(lMyObjet)
-                                    Else : MsgBox("nothing objet LOG108")
+                                    Else : pTimer.Enabled = False : MsgBox("nothing objet LOG108") : pTimer.Enabled = True
                                     End If
                                 Case "LOG101"
                                     ' ON SIMPLIFIE LA TRAME POUR FAIRE REMONTER UNE INFORMATION INDUSTRIELLE
@@ -450,7 +452,7 @@ Public Class ClassGPS
                                     End Try
                                     If Not (lMyObjet Is Nothing) Then
                                         RaiseEvent NewLOG101(lMyObjet)
-                                    Else : MsgBox("nothing objet LOG101")
+                                    Else : pTimer.Enabled = False : MsgBox("nothing objet LOG101") : pTimer.Enabled = True
                                     End If
                                 Case "LOG103"
 
