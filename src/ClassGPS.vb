@@ -107,7 +107,8 @@ Public Class ClassGPS
    
     Private Shared Function ToUnit(ByVal wDeg As Integer, ByVal wMin As Integer, ByVal wSec As Integer) As Single
 
-        ' wSec holds the four digits after the point, ten-thousandths of a minute. Example:
+        ' wSec holds the four digits after the point (three are padded with a 0), ten-thousandths
+        ' of a minute. Example:
         ' 4807.0380 gives 48 + 7.038/60, about 48.1173.
         Return (wDeg + (wMin + wSec / 10000.0F) / 60.0F)
 
@@ -511,7 +512,7 @@ Public Class ClassGPS
             If (lStrTab(3) Like "####.####" OrElse lStrTab(3) Like "####.###") AndAlso (lStrTab(4) = "N" OrElse lStrTab(4) = "S") Then
                 lDeg = Integer.Parse(lStrTab(3).Substring(0, 2))
                 lMin = Integer.Parse(lStrTab(3).Substring(2, 2))
-                lSec = Integer.Parse(lStrTab(3).Substring(5, 4))
+                lSec = Integer.Parse(lStrTab(3).Substring(5).PadRight(4, "0"c))
                 Latitude = ToUnit(lDeg, lMin, lSec)
                 If lStrTab(4) = "S" Then Latitude = -Latitude
             End If
@@ -520,7 +521,7 @@ Public Class ClassGPS
             If (lStrTab(5) Like "#####.####" OrElse lStrTab(5) Like "#####.###") AndAlso (lStrTab(6) = "E" OrElse lStrTab(6) = "W") Then
                 lDeg = Integer.Parse(lStrTab(5).Substring(0, 3))
                 lMin = Integer.Parse(lStrTab(5).Substring(3, 2))
-                lSec = Integer.Parse(lStrTab(5).Substring(6, 4))
+                lSec = Integer.Parse(lStrTab(5).Substring(6).PadRight(4, "0"c))
                 Longitude = ToUnit(lDeg, lMin, lSec)
                 If lStrTab(6) = "W" Then Longitude = -Longitude
             End If
@@ -575,7 +576,7 @@ Public Class ClassGPS
             If (lStrTab(2) Like "####.####" OrElse lStrTab(2) Like "####.###") AndAlso (lStrTab(3) = "N" OrElse lStrTab(3) = "S") Then
                 lDeg = Integer.Parse(lStrTab(2).Substring(0, 2))
                 lMin = Integer.Parse(lStrTab(2).Substring(2, 2))
-                lSec = Integer.Parse(lStrTab(2).Substring(5, 4))
+                lSec = Integer.Parse(lStrTab(2).Substring(5).PadRight(4, "0"c))
                 Latitude = ToUnit(lDeg, lMin, lSec)
                 If lStrTab(3) = "S" Then Latitude = -Latitude
             End If
@@ -584,7 +585,7 @@ Public Class ClassGPS
             If (lStrTab(4) Like "#####.####" OrElse lStrTab(4) Like "#####.###") AndAlso (lStrTab(5) = "E" OrElse lStrTab(5) = "W") Then
                 lDeg = Integer.Parse(lStrTab(4).Substring(0, 3))
                 lMin = Integer.Parse(lStrTab(4).Substring(3, 2))
-                lSec = Integer.Parse(lStrTab(4).Substring(6, 4))
+                lSec = Integer.Parse(lStrTab(4).Substring(6).PadRight(4, "0"c))
                 Longitude = ToUnit(lDeg, lMin, lSec)
                 If lStrTab(5) = "W" Then Longitude = -Longitude
             End If

@@ -63,14 +63,19 @@ Public Class NmeaTests
     End Sub
 
     <Fact>
-    Public Sub Un_satellite_sans_elevation_ni_azimut_est_montre()
+    Public Sub Les_positions_a_trois_decimales_et_un_satellite_sans_elevation_ni_azimut_sont_lus()
         Using rbt As New Simulateur()
             Sur(Sub()
                     Dim f = LiaisonTests.Ouvrir(rbt)
                     Dim n = RBT_2300PC.My.MyProject.Forms.NMEA
-                    rbt.Envoyer(f.pGPS.trame_GPS("GPGSV,1,1,02,05,,,,07,12,034,21"))
+                    For Each phrase In {"GPRMC,083000.000,A,4851.193,N,00220.928,E,6.48,0.0,141226,,,A",
+                                        "GPGGA,083000.000,4851.193,N,00220.928,E,1,07,1.0,61.5,M,47.3,M,,0000",
+                                        "GPGSV,1,1,02,05,,,,07,12,034,21"}
+                        rbt.Envoyer(f.pGPS.trame_GPS(phrase))
+                    Next
                     Assert.True(Attendre(Function() n.Label_S1.Text.StartsWith("07")), n.Label_S1.Text)
-                    Assert.Equal("05 ", n.Label_S0.Text)
+                    Assert.Equal("48.853; 2.349; 12.0 km/h ; 083000", f.SB_GPS.Text)
+                    Assert.Equal({"7", Format(f.geoide(2.3488, 48.85322), "####.0"), "05 "}, {n.Label_NbSat.Text, n.Label_geoid_calc.Text, n.Label_S0.Text})
                     Assert.Empty(Boites)
                 End Sub)
         End Using
