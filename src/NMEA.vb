@@ -2,7 +2,7 @@ Public Class NMEA
 
     Private Sub muet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles muet.Click
         ' j'envoi la trame ascii de mon choix
-        Form1.pGPS.write(Form1.pGPS.trame_GPS("PROY103, 1, 0"))
+        Form1.pGPS.write(Form1.pGPS.trame_GPS("PROY103,1,0"))
     End Sub
 
     ''' <summary>
