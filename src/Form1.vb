@@ -473,14 +473,14 @@ Public Class Form1
     Private Sub pGPS_NewLOG108(ByVal wLOG108 As ClassGPS.LOG108) Handles pGPS.NewLOG108
         ' Applies the logger configuration on every fifth LOG108 only. Any change of mode, pas or
         ' Stop_Full resets the count, so a pending choice is not overwritten by the next few
-        ' replies.
+        ' replies. The file count is always taken, for the listing that follows.
+        nb_fichiers = wLOG108.nb_fichiers
         If raffraichir >= 4 Then
             Stop_Full.SelectedIndex = wLOG108.stopfull
             mode.SelectedIndex = wLOG108.le_mode
             ' pas lists 1..60, so the index is the interval minus 1; prog_conf_Click adds the 1
             ' back.
             pas.SelectedIndex = wLOG108.le_pas - 1
-            nb_fichiers = wLOG108.nb_fichiers
             raffraichir = 0
         Else
             raffraichir += 1
