@@ -876,8 +876,8 @@ Public Class Form1
             pourcentage.Text = "100%"
             ' Erase-all command. The 100% is shown without waiting for the logger.
             pGPS.write(pGPS.trame_GPS("PROY109,-1"))
+            TextBox1.Text = texte_effacement
         End If
-        TextBox1.Text = texte_effacement
     End Sub
 
     Private Sub prog_conf_Click(ByVal sender As System.Object, _
