@@ -607,11 +607,12 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Plain substring search. It returns False when courte is longer than longue, since the loop
-    ''' does not run.
+    ''' Looks for courte among the two-digit IDs of longue, so that digits read across two IDs
+    ''' match nothing. It returns False when courte is longer than longue, since the loop does not
+    ''' run.
     ''' </summary>
     Public Function contient(ByVal longue As String, ByVal courte As String) As Boolean
-        For i As Integer = 0 To longue.Length - 0 - courte.Length
+        For i As Integer = 0 To longue.Length - 0 - courte.Length Step 2
             If longue.Substring(i, courte.Length) = courte Then
                 Return True
             End If
