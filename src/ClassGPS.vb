@@ -108,8 +108,7 @@ Public Class ClassGPS
     Private Shared Function ToUnit(ByVal wDeg As Integer, ByVal wMin As Integer, ByVal wSec As Integer) As Single
 
         ' wSec holds the four digits after the point (three are padded with a 0), ten-thousandths
-        ' of a minute. Example:
-        ' 4807.0380 gives 48 + 7.038/60, about 48.1173.
+        ' of a minute. Example: 4807.0380 gives 48 + 7.038/60, about 48.1173.
         Return (wDeg + (wMin + wSec / 10000.0F) / 60.0F)
 
     End Function
