@@ -719,9 +719,9 @@ Public Class ClassGPS
         End Sub
 
         Public Sub New(ByVal byteTrame As Byte())
-            Dim le_rapport As String
+            Dim le_hexa As String
             Dim le_min As Integer
-            Dim la_date As String = ""
+            Dim texte_heure As String = ""
             ' A non-zero byte 9 marks a rejected command. The object is then returned empty, with
             ' zero counts.
             If byteTrame(9) <> 0 Then ' si erreur de commande : adresse non valable 
@@ -732,8 +732,8 @@ Public Class ClassGPS
             End If
             num_trame = byteTrame(8) 'cacul de la fin de la trame ou num de trame
             Dim i, le_offset, le_delta, le_sec, le_heure As Integer
-            Dim le_mois As String
-            Dim le_jour As String, lat, lon, alt, vit As Double
+            Dim texte_min As String
+            Dim texte_sec As String
 
             Dim longueur_donnees As Integer = byteTrame(10)
             le_mode = Form1.le_mode
@@ -755,35 +755,31 @@ Public Class ClassGPS
                 ' This is the fraction of the day. Example: 12:00:00 gives 43200 / 86400 = 0.5.
                 quantieme(i) = (le_sec + (60 * le_min) + (3600 * le_heure)) / 86400 '(23.59.59/86400)
 
-                le_jour = Convert.ToString(le_sec).PadLeft(2, "0") ' on recupère lajournée et l'heure
-                le_mois = Convert.ToString(le_min).PadLeft(2, "0")
-                la_date = Convert.ToString(le_heure).PadLeft(2, "0")
+                texte_sec = Convert.ToString(le_sec).PadLeft(2, "0") ' on recupère l'heure, les minutes et les secondes
+                texte_min = Convert.ToString(le_min).PadLeft(2, "0")
+                texte_heure = Convert.ToString(le_heure).PadLeft(2, "0")
                 ' The result is hour:minute:second with two digits each. Example: 9, 5, 7 gives
                 ' "09:05:07".
-                HeureFix(i) = la_date & ":" & le_mois & ":" & le_jour
+                HeureFix(i) = texte_heure & ":" & texte_min & ":" & texte_sec
 
                 ' The bytes are joined from 18 down to 15. ConvertHexToSingle reverses them again,
                 ' so BitConverter reads bytes 15 to 18 in their stored order as a little-endian
                 ' single.
-                le_rapport = dec2hex2car(byteTrame(18 + le_offset)) + dec2hex2car(byteTrame(17 + le_offset)) + dec2hex2car(byteTrame(16 + le_offset)) + dec2hex2car(byteTrame(15 + le_offset))
+                le_hexa = dec2hex2car(byteTrame(18 + le_offset)) + dec2hex2car(byteTrame(17 + le_offset)) + dec2hex2car(byteTrame(16 + le_offset)) + dec2hex2car(byteTrame(15 + le_offset))
                 ' The stored value is in radians. Example: 0.5 rad gives about 28.648 degrees.
-                lat = ConvertHexToSingle(le_rapport) * 180 / Math.PI  ' on converti en radian sous forme hex de 4 octetsvers deg:min:sec
-                Latitude(i) = lat
+                Latitude(i) = ConvertHexToSingle(le_hexa) * 180 / Math.PI  ' on converti en radian sous forme hex de 4 octetsvers deg:min:sec
 
-                le_rapport = dec2hex2car(byteTrame(22 + le_offset)) + dec2hex2car(byteTrame(21 + le_offset)) + dec2hex2car(byteTrame(20 + le_offset)) + dec2hex2car(byteTrame(19 + le_offset))
-                lon = ConvertHexToSingle(le_rapport) * 180 / Math.PI  ' on converti en radian sous forme hex de 4 octetsvers deg:min:sec
-                Longitude(i) = lon
+                le_hexa = dec2hex2car(byteTrame(22 + le_offset)) + dec2hex2car(byteTrame(21 + le_offset)) + dec2hex2car(byteTrame(20 + le_offset)) + dec2hex2car(byteTrame(19 + le_offset))
+                Longitude(i) = ConvertHexToSingle(le_hexa) * 180 / Math.PI  ' on converti en radian sous forme hex de 4 octetsvers deg:min:sec
                 If le_mode >= 1 Then
-                    le_rapport = dec2hex2car(byteTrame(26 + le_offset)) + dec2hex2car(byteTrame(25 + le_offset)) + dec2hex2car(byteTrame(24 + le_offset)) + dec2hex2car(byteTrame(23 + le_offset))
-                    alt = ConvertHexToSingle(le_rapport) ' modif pour Altitude
-                    Altitude(i) = alt
+                    le_hexa = dec2hex2car(byteTrame(26 + le_offset)) + dec2hex2car(byteTrame(25 + le_offset)) + dec2hex2car(byteTrame(24 + le_offset)) + dec2hex2car(byteTrame(23 + le_offset))
+                    Altitude(i) = ConvertHexToSingle(le_hexa) ' modif pour Altitude
                 Else : Altitude(i) = 0
                 End If
 
                 If le_mode = 2 Then
-                    le_rapport = dec2hex2car(byteTrame(30 + le_offset)) + dec2hex2car(byteTrame(29 + le_offset)) + dec2hex2car(byteTrame(28 + le_offset)) + dec2hex2car(byteTrame(27 + le_offset))
-                    vit = ConvertHexToSingle(le_rapport) ' modif pour vitesse
-                    Vitesse(i) = vit
+                    le_hexa = dec2hex2car(byteTrame(30 + le_offset)) + dec2hex2car(byteTrame(29 + le_offset)) + dec2hex2car(byteTrame(28 + le_offset)) + dec2hex2car(byteTrame(27 + le_offset))
+                    Vitesse(i) = ConvertHexToSingle(le_hexa) ' modif pour vitesse
                 Else : Vitesse(i) = 0
                 End If
             Next i
