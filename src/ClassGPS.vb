@@ -484,7 +484,7 @@ Public Class ClassGPS
 
             GpsTrame = wTrame
 
-            Dim lStrTab As String() = wTrame.Split(CChar(","))
+            Dim lStrTab As String() = wTrame.Split(","c)
             Dim lDeg As Integer, lMin As Integer, lSec As Integer
 
             ' Twelve fields are needed so that field 9, the date, exists.
@@ -546,7 +546,7 @@ Public Class ClassGPS
         Public Sub New(ByVal wTrame As String)
 
             GpsTrame = wTrame
-            Dim lStrTab As String() = wTrame.Split(CChar(","))
+            Dim lStrTab As String() = wTrame.Split(","c)
             Dim lDeg As Integer, lMin As Integer, lSec As Integer
 
             If lStrTab.Length < 15 Then Throw New ArgumentException
@@ -612,7 +612,7 @@ Public Class ClassGPS
         Public Sub New(ByVal wTrame As String)
 
             GpsTrame = wTrame
-            Dim lStrTab As String() = wTrame.Split(CChar(","))
+            Dim lStrTab As String() = wTrame.Split(","c)
 
             If lStrTab.Length < 3 Then Throw New ArgumentException
             If lStrTab(0) <> "GPGSV" Then Throw New ArgumentException
@@ -630,9 +630,8 @@ Public Class ClassGPS
                 sat(i) = 0
                 el(i) = 0
                 az(i) = 0
-                ' Every slot 0 to 3 is reset, so unused slots read as 0. sig stores this as the
-                ' string "0".
-                sig(i) = 0
+                ' Every slot 0 to 3 is reset, so unused slots read as 0.
+                sig(i) = "0"
             Next i
 
             ' Elevation and azimuth are empty until the satellite is placed; they stay 0.
@@ -669,7 +668,7 @@ Public Class ClassGPS
 
             GpsTrame = wTrame
 
-            Dim lStrTab As String() = wTrame.Split(CChar(","))
+            Dim lStrTab As String() = wTrame.Split(","c)
            
             If lStrTab.Length < 3 Then Throw New ArgumentException
 
@@ -786,7 +785,7 @@ Public Class ClassGPS
         End Sub
         Public Function dec2hex2car(ByVal dec As Byte) As String
             ' renvoie la valeur hexa de "dec" sous forme d'une chaine à deux caracteres
-            dec2hex2car = Convert.ToString(Convert.ToInt64(Convert.ToString(dec), 10), 16).ToUpper.PadLeft(2, "0")
+            dec2hex2car = Convert.ToString(dec, 16).ToUpper.PadLeft(2, "0")
         End Function
         Private Function ConvertHexToSingle(hexValue As String) As Single
             Dim i As Integer = 0, j As Integer = 0
@@ -815,7 +814,7 @@ Public Class ClassGPS
 
         End Sub
         Public Sub New(ByVal wtrame As String)
-            Dim lStrTab As String() = wtrame.Split(CChar(","))
+            Dim lStrTab As String() = wtrame.Split(","c)
             ' Missing fields throw, and the caller then drops the frame. CDec parses with the
             ' current culture.
             If lStrTab(0) <> "LOG108" Then Throw New ArgumentException
@@ -841,7 +840,7 @@ Public Class ClassGPS
             If wtrame = "LOG101,0" Then
                 nb_trames = 0
             Else
-                Dim lStrTab As String() = wtrame.Split(CChar(","))
+                Dim lStrTab As String() = wtrame.Split(","c)
 
                 If lStrTab(0) <> "LOG101" Then Throw New ArgumentException
                 la_date = lStrTab(1)
