@@ -7,7 +7,7 @@ Imports System.IO.Ports
 ''' the chain.
 ''' </summary>
 Public Class Form1
-#Region "Ch1 Declaration gestion Ports RS232"
+#Region "Declaration gestion Ports RS232"
     Public nb_fichiers As Integer
     Public address_base As Int64
     Public address_fin As Int64
@@ -643,7 +643,7 @@ Public Class Form1
         End If
     End Sub
 
-#Region "Ch4 clicks boutons , saisie commandes"
+#Region "clicks boutons , saisie commandes"
 
     Private Sub muet_Click(ByVal sender As System.Object, _
        ByVal e As System.EventArgs)
@@ -870,7 +870,7 @@ Public Class Form1
         EcrireDump("<trkseg>", nom_fichier & ".gpx")
     End Sub
 
-    Private Sub Efface_Click_1(ByVal sender As System.Object, _
+    Private Sub Efface_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles Efface.Click
         Dim retour As String = "KO"
         If MsgBox(texte_effacer, MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
@@ -947,7 +947,7 @@ Public Class Form1
         Return Valeur & "*" & pGPS.Checksum(Valeur).PadLeft(2, "0") & vbNewLine
     End Function
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAN_Alerte.Click
+    Private Sub PAN_Alerte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PAN_Alerte.Click
         NMEA.ShowDialog()
     End Sub
 
