@@ -246,14 +246,14 @@ Public Class Form1
                     ' The corrected altitude is written back into the array, so all three output
                     ' formats below use it.
                     wLOG102.Altitude(idx) = wLOG102.Altitude(idx) - geoide(wLOG102.Longitude(idx), wLOG102.Latitude(idx))
-                    altitude = Format(wLOG102.Altitude(idx), "#####.0").ToString.Replace(",", ".")
+                    altitude = Format(wLOG102.Altitude(idx), "#####.0").Replace(",", ".")
                     vitesse = wLOG102.Vitesse(idx).ToString.Replace(",", ".")
                     If sortie.SelectedIndex = 0 Then
                         ' The day number and the fraction are joined as text, so quantieme must be
                         ' a fraction of a day below 1 (day D and 0.5 give "D.50000").
                         date_OZI = OZI_date & Format(wLOG102.quantieme(idx), ".00000").Replace(",", ".")
                         ' Metres to feet, matching the "Altitude is in Feet" header line.
-                        altitude_pieds = Format(wLOG102.Altitude(idx) * 3.28084, "#####.0").ToString.Replace(",", ".")
+                        altitude_pieds = Format(wLOG102.Altitude(idx) * 3.28084, "#####.0").Replace(",", ".")
                         ligne = latitude & ",   " & longitude & ",0,    " & altitude_pieds & ",   " & date_OZI & ",," & wLOG102.HeureFix(idx) & ",   " & vitesse
                         fichier_mem &= ligne
                         taille_fichier_mem += 1
@@ -271,7 +271,7 @@ Public Class Form1
                         ligne = ligne & "<ele>" & altitude & "</ele>" & vbCrLf
                         ligne = ligne & "<time>" & date_GPX & wLOG102.HeureFix(idx) & "Z</time>" & vbCrLf
                         ' km/h to m/s for the GPX speed element; 36 km/h gives 10.000.
-                        vitesse = Format(wLOG102.Vitesse(idx) / 3.6, "####0.000").ToString.Replace(",", ".")
+                        vitesse = Format(wLOG102.Vitesse(idx) / 3.6, "####0.000").Replace(",", ".")
                         ligne = ligne & "<speed>" & vitesse & "</speed>" & vbCrLf
                         ligne &= "</trkpt>" & vbCrLf
                         fichier_mem = fichier_mem & ligne & vbCrLf
@@ -289,7 +289,7 @@ Public Class Form1
                         lon_dms = lon2dms(wLOG102.Longitude(idx))
                         ' km/h to knots for the RMC speed field; 18.52 km/h gives 10.
                         noeuds = wLOG102.Vitesse(idx) / 1.852
-                        altitude = Format(wLOG102.Altitude(idx), "#0000.0").ToString.Replace(",", ".")
+                        altitude = Format(wLOG102.Altitude(idx), "#0000.0").Replace(",", ".")
                         trame_GGA = "GPGGA," & heures & minutes & secondes & ".000," & lat_dms & lon_dms & "1,00,," & altitude & ",M,0.0,M,,0000"
                         trame_RMC = "GPRMC," & heures & minutes & secondes & ".000,A," & lat_dms & lon_dms & Format(noeuds, "###0.##").Replace(",", ".") & ",15.15," & date_NMEA & ",,,E"
                         ' "$" stays outside trame_NMEA because the checksum covers only the text
@@ -612,7 +612,7 @@ Public Class Form1
     ''' run.
     ''' </summary>
     Public Function contient(ByVal longue As String, ByVal courte As String) As Boolean
-        For i As Integer = 0 To longue.Length - 0 - courte.Length Step 2
+        For i As Integer = 0 To longue.Length - courte.Length Step 2
             If longue.Substring(i, courte.Length) = courte Then
                 Return True
             End If
@@ -632,7 +632,7 @@ Public Class Form1
     End Sub
 
     Private Sub pGPS_NewInfoRMC(ByVal wInfo As ClassGPS.InfoRMC) Handles pGPS.NewInfoRMC
-        SB_GPS.Text = Format(wInfo.Latitude, "####.000") & "; " & Format(wInfo.Longitude, "####.000") & "; " & Format(wInfo.Vitesse, "###0.0") & " km/h ; " & wInfo.HeureFix.ToString.Split(".")(0)
+        SB_GPS.Text = Format(wInfo.Latitude, "####.000") & "; " & Format(wInfo.Longitude, "####.000") & "; " & Format(wInfo.Vitesse, "###0.0") & " km/h ; " & wInfo.HeureFix.Split(".")(0)
         ' "A" is the RMC valid status; any other value shows yellow.
         If wInfo.Alerte = "A" Then
             PAN_Alerte.BackColor = Color.Chartreuse
@@ -770,11 +770,9 @@ Public Class Form1
         Dim lignefichier As String = ListBox1.SelectedItem
         retour = False
         If dumpAuto = False Then
-            retour = False
             If MsgBox(texte_dump_fichier & dump_path & vbCrLf & lignefichier, MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 retour = True
             Else
-                retour = False
                 dumpAuto = False
                 Exit Sub
             End If
@@ -872,7 +870,6 @@ Public Class Form1
 
     Private Sub Efface_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles Efface.Click
-        Dim retour As String = "KO"
         If MsgBox(texte_effacer, MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             pourcentage.Text = "100%"
             ' Erase-all command. The 100% is shown without waiting for the logger.
@@ -939,7 +936,7 @@ Public Class Form1
 
     Function OZIDate(ByVal datDate As String) As Double
         ' Shifts the Julian day number by 2415019 to give the day count written in .plt files.
-        OZIDate = CDbl(JulianDate(datDate)) - 2.415019 * 10 ^ 6
+        OZIDate = JulianDate(datDate) - 2.415019 * 10 ^ 6
     End Function
 
     Function trame_NMEA(ByVal Valeur As String) As String
@@ -968,7 +965,7 @@ Public Class Form1
             fs = New FileStream(chemin & "\geoid.pbm", FileMode.Open, FileAccess.Read)
             br = New BinaryReader(fs)
             For x = 0 To 14
-                Dim octet As Byte = br.ReadByte()
+                br.ReadByte()
             Next
             ' The first row in the file fills index 178 (latitude 89 after the +89 shift), so rows
             ' run north to south. Each byte minus 110 gives a signed value.
