@@ -6,7 +6,7 @@ Public Class prefer
 
     Private Sub dir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dir.Click
 
-        Dim longfile As Integer
+        Dim nb_parties As Integer
         Dim chemin As String = ""
 
         ' The typed name is discarded; only the folder of the chosen path is used.
@@ -19,10 +19,10 @@ Public Class prefer
 
         ' Only the folder is kept, with its trailing separator (the system's: "\" on Windows, "/"
         ' under Mono): "C:\dumps\rien_ecrire_ici.txt" has 3 parts, and 28 - 19 = 9 gives "C:\dumps\".
-        longfile = savefil.Split(Path.DirectorySeparatorChar).Length
-        Dim [long] As Integer = savefil.Length - _
-            savefil.Split(Path.DirectorySeparatorChar)(longfile - 1).Length
-        chemin = savefil.Substring(0, [long])
+        nb_parties = savefil.Split(Path.DirectorySeparatorChar).Length
+        Dim longueur_dossier As Integer = savefil.Length - _
+            savefil.Split(Path.DirectorySeparatorChar)(nb_parties - 1).Length
+        chemin = savefil.Substring(0, longueur_dossier)
         Dirname.Text = chemin
 
         Form1.dump_path = chemin
@@ -101,10 +101,10 @@ Public Class prefer
 
 
     Public Sub kill_save(ByVal texte As String, Optional ByVal Fichier As String = "\pref.txt")
-        Dim nomFichier As New StreamWriter(cheminCourant & Fichier, False)
+        Dim objWriter As New StreamWriter(cheminCourant & Fichier, False)
         Try
-            nomFichier.WriteLine(texte)
-            nomFichier.Close()
+            objWriter.WriteLine(texte)
+            objWriter.Close()
         Catch
             ' erreur
         End Try
